@@ -104,7 +104,7 @@ Public Class frmFolderBrowser
             ' The root shows as "My Device" but its Tag stays "\".
             strPathName = "My Device"
         Else
-            If Not strParentPath.EndsWith("\") Then strParentPath = strParentPath & "\"
+            If Not strParentPath.EndsWith(Path.DirectorySeparatorChar) Then strParentPath = strParentPath & Path.DirectorySeparatorChar
             ' Leaves just the folder's own name, e.g. parent "\Windows" becomes "\Windows\" and
             ' "\Windows\Fonts" shows as "Fonts".
             strPathName = strPath.Replace(strParentPath, "")
