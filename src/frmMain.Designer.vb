@@ -143,6 +143,7 @@ Partial Class frmMain
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Menu = Me.mnuMain
         Me.Text = "ElviNia"
+        Me.ClientSize = New System.Drawing.Size(240, 268)
 
     End Sub
 End Class

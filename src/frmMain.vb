@@ -255,16 +255,17 @@ Public Class frmMain
                 objScrollHor.Visible = picView.Width > lngTempWidth
 
                 If objScrollHor.Visible Then
-                    ' Scroll range is the hidden overhang; in the same example Maximum is 176 and
-                    ' Value 88, so scrolling starts at the centred view.
-                    objScrollHor.Maximum = picView.Width - lngTempWidth
+                    ' Scroll range is the hidden overhang, which a user reaches at Maximum -
+                    ' LargeChange + 1; in the same example Maximum is 225 and Value 88, so
+                    ' scrolling starts at the centred view.
+                    objScrollHor.Maximum = picView.Width - lngTempWidth + objScrollHor.LargeChange - 1
                     objScrollHor.Value = picView.Left * -1
                 End If
 
                 objScrollVert.Visible = picView.Height > lngTempHeight
 
                 If objScrollVert.Visible Then
-                    objScrollVert.Maximum = picView.Height - lngTempHeight
+                    objScrollVert.Maximum = picView.Height - lngTempHeight + objScrollVert.LargeChange - 1
                     objScrollVert.Value = picView.Top * -1
                 End If
 
