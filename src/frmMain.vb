@@ -66,7 +66,7 @@ Public Class frmMain
         ' Steps wrap around at both ends of the list.
         If FileNro < Files.Count - 1 Then
             FileNro = FileNro + 1
-        Else
+        ElseIf Files.Count > 0 Then
             FileNro = 0
         End If
     End Sub
@@ -151,6 +151,7 @@ Public Class frmMain
 
             ' -1 means no picture is selected.
             If intFileNro = -1 Then
+                If Not picView.Image Is Nothing Then picView.Image.Dispose()
                 picView.Image = Nothing
                 picView.Update()
             Else
@@ -234,7 +235,9 @@ Public Class frmMain
     Private Sub LoadImage()
         Try
             ' A file that cannot be read as an image throws here and the catch below clears the
-            ' view. Scroll bars are hidden on every load and shown again only in Normal mode.
+            ' view. Scroll bars are hidden on every load and shown again only in Normal mode. The
+            ' picture shown before is released first.
+            If Not picView.Image Is Nothing Then picView.Image.Dispose()
             picView.Image = New Bitmap(File)
             objScrollHor.Visible = False
             objScrollVert.Visible = False
@@ -281,10 +284,11 @@ Public Class frmMain
                 picView.Height = picView.Image.Height
 
                 ' Aspect ratio, e.g. 800x600 gives 1.333; on a 240 wide form a landscape image
-                ' becomes 240x180. Portrait and square images are fitted to the height instead.
+                ' becomes 240x180. An image relatively taller than the form is fitted to the height
+                ' instead.
                 Dim dotHor As Double = picView.Image.Width / picView.Image.Height
 
-                If picView.Image.Width > picView.Image.Height Then
+                If dotHor > Me.Width / Me.Height Then
                     picView.Width = Me.Width
                     picView.Height = Me.Width / dotHor
                 Else

@@ -77,8 +77,11 @@ Public Class ViewerTests
     <Fact>
     Public Sub NextStepsOnAndWrapsToTheFirst()
         objMain.Folder = Pics
+        Dim objFirst As Image = objMain.picView.Image
         objMain.mnuPro.PerformClick()
         Assert.Equal("2/4", objMain.lblFileNro.Text)
+        ' The picture stepped away from is released (a disposed image has no size).
+        Assert.Throws(Of ArgumentException)(Function() objFirst.Width)
         objMain.FileNro = 3
         objMain.mnuPro.PerformClick()
         Assert.Equal("1/4", objMain.lblFileNro.Text)
@@ -110,8 +113,10 @@ Public Class ViewerTests
         Assert.Equal(New String() {"Docs", "Empty"}, objRoot.Nodes.Cast(Of TreeNode)().Select(Function(objNode) objNode.Text).OrderBy(Function(s) s))
         Assert.Equal("Pics", objDocs.Nodes(0).Text)
 
+        Dim objRootPicture As Image = objMain.picView.Image
         objBrowser.trvFolders.SelectedNode = objDocs.Nodes(0)
         Assert.Equal(Pics, objMain.Folder)
+        Assert.Throws(Of ArgumentException)(Function() objRootPicture.Width)
         Assert.Equal("1/4", objMain.lblFileNro.Text)
         Assert.Equal("Pics", objMain.mnuPath.Text)
         Assert.False(objBrowser.Visible)
@@ -188,12 +193,13 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
-    Public Sub BestFitFitsPortraitAndSquareToTheHeightAndAFileThatIsNoPictureClearsTheView()
+    Public Sub BestFitFitsPortraitToTheHeightAndSquareToTheWidthAndAFileThatIsNoPictureClearsTheView()
         objMain.Folder = Pics
         ShowFile("one.jpg")
         Assert.Equal(New Size(CInt(objMain.Height * 40 / 60), objMain.Height), objMain.picView.Size)
+        ' The window is taller than wide, so a square picture fills its width.
         ShowFile("two.BMP")
-        Assert.Equal(New Size(objMain.Height, objMain.Height), objMain.picView.Size)
+        Assert.Equal(New Size(objMain.Width, objMain.Width), objMain.picView.Size)
         ShowFile("bad.jpg")
         Assert.Null(objMain.picView.Image)
     End Sub
