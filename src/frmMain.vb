@@ -286,14 +286,14 @@ Public Class frmMain
                 ' Aspect ratio, e.g. 800x600 gives 1.333; on a 240 wide form a landscape image
                 ' becomes 240x180. An image relatively taller than the form is fitted to the height
                 ' instead.
-                Dim dotHor As Double = picView.Image.Width / picView.Image.Height
+                Dim dblAspectRatio As Double = picView.Image.Width / picView.Image.Height
 
-                If dotHor > Me.Width / Me.Height Then
+                If dblAspectRatio > Me.Width / Me.Height Then
                     picView.Width = Me.Width
-                    picView.Height = Me.Width / dotHor
+                    picView.Height = Me.Width / dblAspectRatio
                 Else
                     picView.Height = Me.Height
-                    picView.Width = Me.Height * dotHor
+                    picView.Width = Me.Height * dblAspectRatio
                 End If
 
                 picView.Left = (Me.Width - picView.Width) / 2
