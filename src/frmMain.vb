@@ -201,13 +201,13 @@ Public Class frmMain
             Dim strArquivos As String() = Directory.GetFiles(strTempPath)
             Files.Clear()
 
-            Dim objFile As String
+            Dim strFile As String
             Dim strTempExtension As String
-            For Each objFile In strArquivos
-                strTempExtension = Path.GetExtension(objFile).ToUpper()
+            For Each strFile In strArquivos
+                strTempExtension = Path.GetExtension(strFile).ToUpper()
                 ' Extensions are upper-cased so ".jpg" and ".JPG" both match; only these two
                 ' extensions are listed.
-                If strTempExtension = ".JPG" Or strTempExtension = ".BMP" Then Files.Add(objFile)
+                If strTempExtension = ".JPG" Or strTempExtension = ".BMP" Then Files.Add(strFile)
             Next
 
             ' Setting -1 first clears the old picture, so a folder with no pictures leaves an
@@ -247,28 +247,28 @@ Public Class frmMain
                 picView.Width = picView.Image.Width
                 picView.Height = picView.Image.Height
 
-                Dim lngTempWidth As Integer = Me.Width - objScrollVert.Width
-                Dim lngTempHeight As Integer = Me.Height - objScrollHor.Height
+                Dim intTempWidth As Integer = Me.Width - objScrollVert.Width
+                Dim intTempHeight As Integer = Me.Height - objScrollHor.Height
 
                 ' Centres the picture in the area left beside the scroll bars. When it is larger
                 ' the offset goes negative, e.g. a 400 wide image in a 224 wide area gives Left =
                 ' -88.
-                picView.Left = (lngTempWidth - picView.Width) / 2
-                picView.Top = (lngTempHeight - picView.Height) / 2
-                objScrollHor.Visible = picView.Width > lngTempWidth
+                picView.Left = (intTempWidth - picView.Width) / 2
+                picView.Top = (intTempHeight - picView.Height) / 2
+                objScrollHor.Visible = picView.Width > intTempWidth
 
                 If objScrollHor.Visible Then
                     ' Scroll range is the hidden overhang, which a user reaches at Maximum -
                     ' LargeChange + 1; in the same example Maximum is 225 and Value 88, so
                     ' scrolling starts at the centred view.
-                    objScrollHor.Maximum = picView.Width - lngTempWidth + objScrollHor.LargeChange - 1
+                    objScrollHor.Maximum = picView.Width - intTempWidth + objScrollHor.LargeChange - 1
                     objScrollHor.Value = picView.Left * -1
                 End If
 
-                objScrollVert.Visible = picView.Height > lngTempHeight
+                objScrollVert.Visible = picView.Height > intTempHeight
 
                 If objScrollVert.Visible Then
-                    objScrollVert.Maximum = picView.Height - lngTempHeight + objScrollVert.LargeChange - 1
+                    objScrollVert.Maximum = picView.Height - intTempHeight + objScrollVert.LargeChange - 1
                     objScrollVert.Value = picView.Top * -1
                 End If
 
